@@ -92,7 +92,7 @@ Public Class OBJDiaporama
         m_content("autoplay") = AUTOPLAY.NONE
         m_content("orientation") = ORIENTATION.HORIZONTAL
         ' The titles object maps each child canvas name to its title string.
-        m_content("titles") = New LitJson.JsonData()
+        m_content("titles") = LitJson.JsonMapper.ToObject("{}")
     End Sub
 
     Public Overrides Sub Init(ByVal objet As Object)
@@ -819,7 +819,7 @@ Public Class OBJDiaporama
     ''' dropped, and new slides get an empty title, while existing titles are kept.
     ''' </summary>
     Public Sub resetTitles()
-        Dim titlesJson As New LitJson.JsonData()
+        Dim titlesJson As LitJson.JsonData = LitJson.JsonMapper.ToObject("{}")
         Dim strarrayobject() As String
         m_objectwrp.GetChildsName(strarrayobject)
         For iobj As Integer = 0 To strarrayobject.Length - 1
@@ -883,7 +883,7 @@ Public Class OBJDiaporama
         Try
             ' Only navigationType is taken from the property bag. A "NULL" value is ignored, and a
             ' value that cannot be converted is silently skipped.
-            If jsonDataContent.Contains("navigationType") AndAlso CStr(jsonDataContent("navigationType")) <> "NULL" Then
+            If jsonDataContent.ContainsKey("navigationType") AndAlso jsonDataContent("navigationType").ToString() <> "NULL" Then
                 m_content("navigationType") = CType(jsonDataContent("navigationType"), Integer)
             End If
         Catch
