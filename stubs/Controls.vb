@@ -87,7 +87,7 @@ Namespace LMWebCreatorKernelRes10
 
         ''' <summary>Asks for an image file; returns its path, or "" when cancelled.</summary>
         Public Function GetImageFile(ByVal owner As IWin32Window, ByVal current As String, ByVal checkFileExists As Boolean) As String
-            Using dialog As New OpenFileDialog With {.FileName = current, .CheckFileExists = checkFileExists, .Filter = "Images|*.jpg;*.jpeg;*.png;*.gif|All files|*.*"}
+            Using dialog As New OpenFileDialog With {.FileName = current, .InitialDirectory = If(IO.File.Exists(current), IO.Path.GetDirectoryName(current), Environment.CurrentDirectory), .CheckFileExists = checkFileExists, .Filter = "Images|*.jpg;*.jpeg;*.png;*.gif|All files|*.*"}
                 Return If(dialog.ShowDialog(owner) = DialogResult.OK, dialog.FileName, "")
             End Using
         End Function
