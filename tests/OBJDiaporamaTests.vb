@@ -4,23 +4,7 @@ Public Class OBJDiaporamaTests
     ''' <summary>Creates a slideshow the way the editor does, through the kernel.</summary>
     Private Function NewSlideshow(Optional ByVal mobile As Boolean = False) As OBJDiaporama
         m_kernel.m_isjQueryMobileVersion = mobile
-        Return New KernManage.CKernelManage().GetManageObjectFromName(m_kernel, m_kernel.AddObjectNoDlgDim0("LMDiaporama"))
-    End Function
-
-    Private Function Wrapper(ByVal name As String) As CLMObject
-        Dim obj As CLMObject = Nothing
-        m_kernel.GetObjectFromName(name, obj)
-        Return obj
-    End Function
-
-    Private Function Slides(ByVal d As OBJDiaporama) As String()
-        Dim names As String() = Nothing
-        d.m_objectwrp.GetChildsName(names)
-        Return names
-    End Function
-
-    Private Function Canvas(ByVal name As String) As LMCanvas.OBJCanvas
-        Return New KernManage.CKernelManage().GetManageObjectFromName(m_kernel, name)
+        Return Helpers.NewSlideshow(m_kernel)
     End Function
 
     <Fact>
@@ -167,7 +151,7 @@ Public Class OBJDiaporamaTests
         Dim d = NewSlideshow()
         d.m_objectwrp.floating = 1
         d.AddNewSlide()
-        Dim slide = Wrapper(Slides(d).Single())
+        Dim slide = Wrapper(m_kernel, Slides(d).Single())
         Assert.Equal("LMCanvas.dll", slide.dllname)
         Assert.True(slide.Lock)
         Assert.Equal({0, 0, 0, 800, 300}, {slide.floating, slide.x, slide.y, slide.w, slide.h})
@@ -180,15 +164,15 @@ Public Class OBJDiaporamaTests
         d.AddNewSlide()
         Dim names = Slides(d)
         d.m_content("titles")(names(0)) = "One"
-        Canvas(names(1)).m_Title = "stale"
+        Canvas(m_kernel, names(1)).m_Title = "stale"
         d.m_objectwrp.w = 640
         d.ReGenerate()
-        Assert.Equal({"One", ""}, {Canvas(names(0)).m_Title, Canvas(names(1)).m_Title})
-        Assert.Equal(640, Wrapper(names(1)).w)
+        Assert.Equal({"One", ""}, {Canvas(m_kernel, names(0)).m_Title, Canvas(m_kernel, names(1)).m_Title})
+        Assert.Equal(640, Wrapper(m_kernel, names(1)).w)
 
         d.m_content("titles")(names(1)) = "Two"
         Assert.Equal("", d.GetInfo())
-        Assert.Equal("Two", Canvas(names(1)).m_Title)
+        Assert.Equal("Two", Canvas(m_kernel, names(1)).m_Title)
     End Sub
 
     <Fact>
@@ -199,7 +183,7 @@ Public Class OBJDiaporamaTests
         d.AddNewSlide()
         Dim names = Slides(d)
         d.selectSlide(names(1))
-        Assert.Equal({False, True, False}, names.Select(Function(n) Wrapper(n).IsEditVisible).ToArray())
+        Assert.Equal({False, True, False}, names.Select(Function(n) Wrapper(m_kernel, n).IsEditVisible).ToArray())
         Assert.Equal(names(1), m_kernel.ActiveParent)
         Assert.Equal(1, d.getSelectedSlideIndex())
         d.selectSlide("unknown")
@@ -212,7 +196,7 @@ Public Class OBJDiaporamaTests
         d.m_extensibleChecked = True
         Assert.True(d.IsParentThePage())
         Dim box As String = m_kernel.AddObjectNoDlgDim0("LMCanvas")
-        Wrapper(box).AddChild(d.ObjectName)
+        Wrapper(m_kernel, box).AddChild(d.ObjectName)
         Assert.False(d.IsParentThePage())
         Assert.False(d.m_extensibleChecked)
         Assert.False(d.m_extensibleEnabled)

@@ -22,7 +22,7 @@ Public Class TabDiaporamaTests
 
     ''' <summary>Creates a slideshow through the kernel and opens its property tab.</summary>
     Private Function Open(Optional ByVal slides As Integer = 0) As OBJDiaporama
-        Dim d As OBJDiaporama = New KernManage.CKernelManage().GetManageObjectFromName(m_kernel, m_kernel.AddObjectNoDlgDim0("LMDiaporama"))
+        Dim d As OBJDiaporama = NewSlideshow(m_kernel)
         For i As Integer = 1 To slides
             d.AddNewSlide()
         Next
@@ -34,22 +34,6 @@ Public Class TabDiaporamaTests
 
     Private Function Find(Of T As Control)(ByVal name As String) As T
         Return CType(m_page.Controls.Find(name, True).Single(), T)
-    End Function
-
-    Private Function Slides(ByVal d As OBJDiaporama) As String()
-        Dim names As String() = Nothing
-        d.m_objectwrp.GetChildsName(names)
-        Return names
-    End Function
-
-    Private Function Slide(ByVal name As String) As LMCanvas.OBJCanvas
-        Return New KernManage.CKernelManage().GetManageObjectFromName(m_kernel, name)
-    End Function
-
-    Private Function Wrapper(ByVal name As String) As CLMObject
-        Dim obj As CLMObject = Nothing
-        m_kernel.GetObjectFromName(name, obj)
-        Return obj
     End Function
 
     ''' <summary>Picks an entry of a colour picker as a user does.</summary>
@@ -103,7 +87,7 @@ Public Class TabDiaporamaTests
         Assert.Equal(5, Find(Of ComboBox)("cbBodyGradientStyle").Items.Count)
         Assert.Equal(Slides(first).Select(Function(n) n & "  -  "), Find(Of ListBox)("lbxSelectSlide").Items.Cast(Of String))
 
-        Dim second As OBJDiaporama = New KernManage.CKernelManage().GetManageObjectFromName(m_kernel, m_kernel.AddObjectNoDlgDim0("LMDiaporama"))
+        Dim second As OBJDiaporama = NewSlideshow(m_kernel)
         second.m_content("orientation") = 1
         m_page.Controls.Clear()
         second.ShowTabElement(m_page)
@@ -133,7 +117,7 @@ Public Class TabDiaporamaTests
         Assert.Equal(2, Find(Of ListBox)("lbxSelectSlide").Items.Count)
         Assert.Equal(1, Find(Of ListBox)("lbxSelectSlide").SelectedIndex)
         Assert.True(Find(Of Button)("btnDeleteSlide").Enabled And Find(Of Button)("btnMoveUp").Enabled And Find(Of Button)("btnMoveDown").Enabled)
-        Assert.True(Wrapper(Slides(d)(1)).Lock)
+        Assert.True(Wrapper(m_kernel, Slides(d)(1)).Lock)
     End Sub
 
     <Fact>
@@ -141,12 +125,12 @@ Public Class TabDiaporamaTests
         Dim d = Open(2)
         Dim names = Slides(d)
         d.m_content("titles")(names(0)) = "One"
-        Slide(names(0)).m_BackgroundColor1 = "#FFFFFF"
-        Slide(names(0)).m_BackgroundColor2 = "#000000"
-        Slide(names(0)).m_GradientStyle = 2
-        Slide(names(0)).m_BodyBGFilename = "sea.png"
+        Canvas(m_kernel, names(0)).m_BackgroundColor1 = "#FFFFFF"
+        Canvas(m_kernel, names(0)).m_BackgroundColor2 = "#000000"
+        Canvas(m_kernel, names(0)).m_GradientStyle = 2
+        Canvas(m_kernel, names(0)).m_BodyBGFilename = "sea.png"
         Find(Of ListBox)("lbxSelectSlide").SelectedIndex = 0
-        Assert.Equal({True, False}, names.Select(Function(n) Wrapper(n).IsEditVisible).ToArray())
+        Assert.Equal({True, False}, names.Select(Function(n) Wrapper(m_kernel, n).IsEditVisible).ToArray())
         Assert.Equal("One", Find(Of TextBox)("txtTitle").Text)
         Assert.Equal("#FFFFFF", Find(Of LMWebCreatorKernelRes10.UCLibColorCombo)("UcLibBackgroundColor1").Couleur)
         Assert.Equal("#000000", Find(Of LMWebCreatorKernelRes10.UCLibColorCombo)("UcLibBackgroundColor2").Couleur)
@@ -162,7 +146,7 @@ Public Class TabDiaporamaTests
         title.Text = "Second"
         Raise(title, "OnKeyUp", New KeyEventArgs(Keys.Enter))
         Assert.Equal("Second", CStr(d.m_content("titles")(names(1))))
-        Assert.Equal("Second", Slide(names(1)).m_Title)
+        Assert.Equal("Second", Canvas(m_kernel, names(1)).m_Title)
 
         title.Text = "Changed"
         Raise(title, "OnKeyUp", New KeyEventArgs(Keys.Escape))
@@ -171,7 +155,7 @@ Public Class TabDiaporamaTests
         title.Text = "Left"
         Raise(title, "OnLostFocus", EventArgs.Empty)
         Assert.Equal("Left", CStr(d.m_content("titles")(names(1))))
-        Assert.Equal("Left", Slide(names(1)).m_Title)
+        Assert.Equal("Left", Canvas(m_kernel, names(1)).m_Title)
     End Sub
 
     <Fact>
@@ -181,7 +165,7 @@ Public Class TabDiaporamaTests
         Find(Of ListBox)("lbxSelectSlide").SelectedIndex = 1
         Find(Of Button)("btnDeleteSlide").PerformClick()
         Assert.Equal({names(0), names(2)}, Slides(d))
-        Assert.Null(Wrapper(names(1)))
+        Assert.Null(Wrapper(m_kernel, names(1)))
         Assert.Equal(2, Find(Of ListBox)("lbxSelectSlide").Items.Count)
     End Sub
 
@@ -207,7 +191,7 @@ Public Class TabDiaporamaTests
     <Fact>
     Public Sub ColoursAndGradientGoOntoTheSelectedSlide()
         Dim d = Open(1)
-        Dim current = Slide(Slides(d)(0))
+        Dim current = Canvas(m_kernel, Slides(d)(0))
         Dim colour2 = Find(Of Control)("UcLibBackgroundColor2")
         Assert.False(colour2.Visible)
         PickColour("UcLibBackgroundColor1", 3)
@@ -222,7 +206,7 @@ Public Class TabDiaporamaTests
     <Fact>
     Public Sub ImageIsChosenRefusedByTypeAndCleared()
         Dim d = Open(1)
-        Dim current = Slide(Slides(d)(0))
+        Dim current = Canvas(m_kernel, Slides(d)(0))
         Dim folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
         Dim png As String = IO.Path.Combine(folder, "sea.png")
         Dim txt As String = IO.Path.Combine(folder, "notes.txt")
@@ -249,10 +233,10 @@ Public Class TabDiaporamaTests
         Dim box = Find(Of CheckBox)("cbxExtensible")
         box.Checked = True
         Assert.True(d.m_extensibleChecked)
-        Assert.Equal({-1, -1, -1}, Slides(d).Select(Function(n) Wrapper(n).IsFullWidth).Concat({d.m_objectwrp.IsFullWidth}).ToArray())
+        Assert.Equal({-1, -1, -1}, Slides(d).Select(Function(n) Wrapper(m_kernel, n).IsFullWidth).Concat({d.m_objectwrp.IsFullWidth}).ToArray())
         Assert.False(Find(Of Label)("extensibleNoticeLabel").Visible)
 
-        Wrapper(m_kernel.AddObjectNoDlgDim0("LMCanvas")).AddChild(d.ObjectName)
+        Wrapper(m_kernel, m_kernel.AddObjectNoDlgDim0("LMCanvas")).AddChild(d.ObjectName)
         Assert.False(box.Enabled)
         Assert.False(box.Checked)
         Assert.True(Find(Of Label)("extensibleNoticeLabel").Visible)
