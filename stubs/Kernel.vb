@@ -8,7 +8,8 @@ Namespace LMHypKernelWrp10
         Public m_applicationLanguage As String = "en-US"
         Public ActiveParent As String
         Public ReadOnly Page As New CLMObject(Me, "LMPage.dll", "Page")
-        Private ReadOnly m_objects As New Dictionary(Of String, CLMObject)
+        Public Event Changed()
+        Friend ReadOnly m_objects As New List(Of CLMObject)
         Private ReadOnly m_selected As New List(Of String)
 
         Public Function isjQueryMobileVersion() As Boolean
@@ -22,13 +23,13 @@ Namespace LMHypKernelWrp10
         ''' <summary>Creates an object of the named plug-in on the page and returns its name.</summary>
         Public Function AddObjectNoDlgDim0(ByVal name As String) As String
             Dim i As Integer = 1
-            While m_objects.ContainsKey(name & i)
+            While m_objects.Exists(Function(o) o.objectname = name & i)
                 i += 1
             End While
             Dim obj As New CLMObject(Me, name & ".dll", name & i)
-            m_objects.Add(obj.objectname, obj)
+            m_objects.Add(obj)
             obj.m_parent = Page
-            Page.m_children.Add(obj.objectname)
+            Page.m_children.Add(obj)
             If name = "LMCanvas" Then
                 obj.m_manage = New LMCanvas.OBJCanvas
             Else
@@ -40,16 +41,15 @@ Namespace LMHypKernelWrp10
         End Function
 
         Public Sub GetObjectFromName(ByVal name As String, ByRef obj As CLMObject)
-            obj = Nothing
-            If name IsNot Nothing Then m_objects.TryGetValue(name, obj)
+            obj = m_objects.Find(Function(o) o.objectname = name)
         End Sub
 
         Public Sub SetEditVisibleStateToObject(ByVal name As String, ByVal state As Integer)
-            m_objects(name).IsEditVisible = state <> 0
+            m_objects.Find(Function(o) o.objectname = name).IsEditVisible = state <> 0
         End Sub
 
         Public Sub SelectObjectByName(ByVal name As String)
-            If m_objects.ContainsKey(name) AndAlso Not m_selected.Contains(name) Then m_selected.Add(name)
+            If Not m_selected.Contains(name) Then m_selected.Add(name)
         End Sub
 
         Public Sub UnSelectAll()
@@ -58,21 +58,18 @@ Namespace LMHypKernelWrp10
 
         ''' <summary>Deletes the selected objects that are not locked, with their children.</summary>
         Public Sub DeleteSelectObjets()
-            For Each name As String In m_selected.ToArray()
-                If m_objects.ContainsKey(name) AndAlso Not m_objects(name).Lock Then
-                    Dim obj As CLMObject = m_objects(name)
-                    obj.m_parent.m_children.Remove(name)
-                    Delete(obj)
-                End If
+            For Each obj As CLMObject In m_objects.Where(Function(o) m_selected.Contains(o.objectname) AndAlso Not o.Lock).ToArray()
+                obj.m_parent.m_children.Remove(obj)
+                Delete(obj)
             Next
             m_selected.Clear()
         End Sub
 
         Private Sub Delete(ByVal obj As CLMObject)
-            For Each child As String In obj.m_children
-                Delete(m_objects(child))
+            For Each child As CLMObject In obj.m_children
+                Delete(child)
             Next
-            m_objects.Remove(obj.objectname)
+            m_objects.Remove(obj)
         End Sub
 
         ''' <summary>Moves the object one place toward the first of its parent's children.</summary>
@@ -86,14 +83,15 @@ Namespace LMHypKernelWrp10
         End Sub
 
         Private Sub MoveAmongSiblings(ByVal name As String, ByVal offset As Integer)
-            Dim siblings As List(Of String) = m_objects(name).m_parent.m_children
-            Dim i As Integer = siblings.IndexOf(name)
+            Dim obj As CLMObject = m_objects.Find(Function(o) o.objectname = name)
+            Dim siblings As List(Of CLMObject) = obj.m_parent.m_children
+            Dim i As Integer = siblings.IndexOf(obj)
             If i + offset < 0 OrElse i + offset >= siblings.Count Then Exit Sub
             siblings(i) = siblings(i + offset)
-            siblings(i + offset) = name
+            siblings(i + offset) = obj
         End Sub
 
-        ' The editor's undo and refresh work, not needed by the stand-in.
+        ' The editor's undo work, not needed by the stand-in.
         Public Sub undopropertyMarkBegin(ByVal b As Boolean)
         End Sub
 
@@ -103,13 +101,17 @@ Namespace LMHypKernelWrp10
         Public Sub PushUndoModifyObject(ByVal obj As CLMObject, ByVal b As Boolean)
         End Sub
 
+        ' The refresh calls tell the editor's window to show the objects again.
         Public Sub RaiseEventObjectMoved(ByVal n As Integer)
+            RaiseEvent Changed()
         End Sub
 
         Public Sub ReflectPropertyChange(ByVal name As String)
+            RaiseEvent Changed()
         End Sub
 
         Public Sub ReflectSizeChange(ByVal name As String)
+            RaiseEvent Changed()
         End Sub
 
         Public Sub PlaceFloatingBoxs()
@@ -135,7 +137,7 @@ Namespace LMHypKernelWrp10
         Public DelayApp As Integer
         Friend m_kernel As CLMKernel
         Friend m_parent As CLMObject
-        Friend m_children As New List(Of String)
+        Friend m_children As New List(Of CLMObject)
         Friend m_manage As KernelManageObject.CLMManageObject
 
         Public Sub New(ByVal kernel As CLMKernel, ByVal dll As String, ByVal name As String)
@@ -162,16 +164,16 @@ Namespace LMHypKernelWrp10
         End Sub
 
         Public Sub GetChildsName(ByRef names As String())
-            names = m_children.ToArray()
+            names = m_children.Select(Function(c) c.objectname).ToArray()
         End Sub
 
         ''' <summary>Moves the named object under this one.</summary>
         Public Sub AddChild(ByVal name As String)
             Dim obj As CLMObject = Nothing
             m_kernel.GetObjectFromName(name, obj)
-            obj.m_parent.m_children.Remove(name)
+            obj.m_parent.m_children.Remove(obj)
             obj.m_parent = Me
-            m_children.Add(name)
+            m_children.Add(obj)
             obj.m_manage.OnParentChanged()
         End Sub
 

@@ -162,6 +162,22 @@ Namespace LMCanvas
             End Get
         End Property
 
+        Public Overrides Function Save(ByVal fio As KernFileIO.KernFileIO) As Boolean
+            For Each value As String In {m_Title, m_BackgroundColor1, m_BackgroundColor2, m_GradientStyle, m_BodyBGFilename}
+                fio.WriteString(value)
+            Next
+            Return True
+        End Function
+
+        Public Overrides Function Load(ByVal fio As KernFileIO.KernFileIO) As Boolean
+            fio.LoadStringW(m_Title)
+            fio.LoadStringW(m_BackgroundColor1)
+            fio.LoadStringW(m_BackgroundColor2)
+            fio.LoadStringW(m_GradientStyle)
+            fio.LoadStringW(m_BodyBGFilename)
+            Return True
+        End Function
+
         ''' <summary>The file name the page uses for the background image; Nothing for a refused type.</summary>
         Public Function getImageFilenameForHTML() As String
             If Not validExtensions.Contains(IO.Path.GetExtension(m_BodyBGFilename).TrimStart("."c).ToLower()) Then Return Nothing
