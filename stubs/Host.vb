@@ -1,7 +1,6 @@
 ' Stand-in for the web-site editor's window, which is not available here: it loads the plug-in
 ' (LMDiaporama.dll, beside Host.exe) and does the editor's part of each job, and no more.
 ' Start: Host.exe [--mobile] [--preset FILE] [FILE]
-Imports LMHypKernelWrp10
 
 Module Program
     <STAThread>
@@ -15,7 +14,6 @@ Public Class HostWindow
     Inherits Form
 
     Private WithEvents m_kernel As New CLMKernelClass
-    Private ReadOnly m_manage As New KernManage.CKernelManage
     Private ReadOnly m_preset As String
     Private ReadOnly m_tree As New TreeView With {.Dock = DockStyle.Left, .Width = 300, .HideSelection = False, .ImageList = New ImageList}
     Private ReadOnly m_tabs As New TabControl With {.Dock = DockStyle.Fill}

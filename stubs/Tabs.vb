@@ -1,6 +1,5 @@
 ' Stand-in for the web-site editor's own property tabs (Options, Position, Actions), which are not
 ' available here: just the members that the plug-in calls.
-Imports LMHypKernelWrp10
 
 ''' <summary>One of the editor's tabs; an object shows or hides it through Visible.</summary>
 Public Class EditorTab
