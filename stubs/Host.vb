@@ -21,6 +21,7 @@ Public Class HostWindow
     Private ReadOnly m_options As New OptionsTab With {.Name = "Options"}
     Private ReadOnly m_position As New PositionTab With {.Name = "Position"}
     Private ReadOnly m_actions As New EditorTab With {.Name = "Actions"}
+    Private ReadOnly m_editorTabs As EditorTab() = {m_options, m_position, m_actions}
     Private m_refreshing As Boolean
 
     Public Sub New(ByVal args As String())
@@ -39,7 +40,7 @@ Public Class HostWindow
             AddHandler button.Click, Sub() action.Value.Invoke()
             buttons.Controls.Add(button)
         Next
-        For Each tab As Control In {m_options, m_position, m_actions}
+        For Each tab As EditorTab In m_editorTabs
             tab.Dock = DockStyle.Fill
         Next
         m_tabs.TabPages.Add(m_ownTab)
@@ -68,9 +69,7 @@ Public Class HostWindow
     End Function
 
     Private Function Insert(ByVal kind As String) As CLMObject
-        Dim obj As CLMObject = Nothing
-        m_kernel.GetObjectFromName(m_kernel.AddObjectNoDlgDim0(kind), obj)
-        Return obj
+        Return m_kernel.Find(m_kernel.AddObjectNoDlgDim0(kind))
     End Function
 
     Private Sub InsertSlideshow()
@@ -95,8 +94,7 @@ Public Class HostWindow
     End Sub
 
     Private Sub MoveIntoBox()
-        Dim slideshow As Object = SelectedSlideshow()
-        If slideshow Is Nothing Then Exit Sub
+        If SelectedSlideshow() Is Nothing Then Exit Sub
         Dim moved As CLMObject = Selected
         Dim box As CLMObject = Insert("LMCanvas")
         box.SetXYWH(moved.x, moved.y, moved.w, moved.h, True)
@@ -106,8 +104,7 @@ Public Class HostWindow
     End Sub
 
     Private Sub MoveToPage()
-        Dim slideshow As Object = SelectedSlideshow()
-        If slideshow Is Nothing Then Exit Sub
+        If SelectedSlideshow() Is Nothing Then Exit Sub
         Dim moved As CLMObject = Selected
         moved.SetXYWH(moved.m_parent.x + moved.x, moved.YRelativeToPage, moved.w, moved.h, True)
         m_kernel.Page.AddChild(moved.objectname)
@@ -159,18 +156,14 @@ Public Class HostWindow
         Dim fio As New KernFileIO.KernFileIO
         fio.Strings.AddRange(LitJson.JsonMapper.ToObject(Of List(Of String))(IO.File.ReadAllText(file)))
         Dim kind As String = "", name As String = "", parentName As String = "", values As String = ""
-        While fio.Strings.Count > 0
-            Try
-                fio.LoadStringW(kind)
-            Catch ex As ArgumentOutOfRangeException
-                Exit While
-            End Try
+        While Not fio.AtEnd
+            fio.LoadStringW(kind)
             fio.LoadStringW(name)
             fio.LoadStringW(parentName)
             fio.LoadStringW(values)
             Dim obj As CLMObject = Insert(kind)
             obj.objectname = name
-            If parentName <> "" Then m_kernel.m_objects.Find(Function(o) o.objectname = parentName).AddChild(name)
+            If parentName <> "" Then m_kernel.Find(parentName).AddChild(name)
             Dim v As Integer() = values.Split(","c).Select(Function(n) CInt(n)).ToArray()
             obj.SetXYWH(v(0), v(1), v(2), v(3), False)
             obj.floating = v(4) : obj.margin_top = v(5) : obj.margin_bottom = v(6) : obj.margin_left = v(7)
@@ -187,15 +180,16 @@ Public Class HostWindow
             Dim objects As List(Of CLMObject) = AllObjects(m_kernel.Page).ToList()
             Dim html As New KernFileIO.KernFileIO
             html.WriteString("<!DOCTYPE html>" & vbLf & "<html><head><meta charset='utf-8'>" & vbLf & "<style>" & vbLf)
-            For Each obj As CLMObject In objects
-                Dim rule As String = "#" & obj.objectname & " {position:absolute;left:" & obj.x & "px;top:" & obj.y & "px;width:" & obj.w & "px;height:" & obj.h & "px;z-index:" & objects.IndexOf(obj) & "}"
-                obj.m_manage.ExportCSSObject(html, rule, "", obj.objectname, objects.IndexOf(obj), obj.IsInitialyVisible, obj.x, obj.y, obj.w, obj.h)
+            For zindex As Integer = 0 To objects.Count - 1
+                Dim obj As CLMObject = objects(zindex)
+                Dim rule As String = "#" & obj.objectname & " {position:absolute;left:" & obj.x & "px;top:" & obj.y & "px;width:" & obj.w & "px;height:" & obj.h & "px;z-index:" & zindex & "}"
+                obj.m_manage.ExportCSSObject(html, rule, "", obj.objectname, zindex, obj.IsInitialyVisible, obj.x, obj.y, obj.w, obj.h)
                 html.WriteString(vbLf)
             Next
             html.WriteString("</style>" & vbLf)
             Dim scripts As New KernFileIO.KernFileIO
-            For Each obj As CLMObject In objects
-                obj.m_manage.ExportDHTMLOtherScriptPre(html, objects.IndexOf(obj), scripts)
+            For zindex As Integer = 0 To objects.Count - 1
+                objects(zindex).m_manage.ExportDHTMLOtherScriptPre(html, zindex, scripts)
             Next
             html.WriteString(vbLf & "</head><body>" & vbLf)
             ExportLayout(html, m_kernel.Page)
@@ -268,13 +262,13 @@ Public Class HostWindow
         Dim manage As KernelManageObject.CLMManageObject = Selected.m_manage
         m_ownTab.Text = If(manage.GetPresetName() = "", Selected.objectname, manage.GetPresetName())
         manage.ShowTabElement(m_ownTab)
-        For Each tab As EditorTab In {m_options, m_position, m_actions}
+        For Each tab As EditorTab In m_editorTabs
             tab.Visible = False
         Next
         manage.SetTabOptions(m_options)
         manage.SetTabPosition(m_position)
         manage.SetTabActions(m_actions)
-        For Each tab As EditorTab In {m_options, m_position, m_actions}
+        For Each tab As EditorTab In m_editorTabs
             If tab.Shown Then
                 m_tabs.TabPages.Add(tab.Name)
                 m_tabs.TabPages(m_tabs.TabPages.Count - 1).Controls.Add(tab)

@@ -41,11 +41,16 @@ Namespace LMHypKernelWrp10
         End Function
 
         Public Sub GetObjectFromName(ByVal name As String, ByRef obj As CLMObject)
-            obj = m_objects.Find(Function(o) o.objectname = name)
+            obj = Find(name)
         End Sub
 
+        ''' <summary>The object of that name, or Nothing.</summary>
+        Friend Function Find(ByVal name As String) As CLMObject
+            Return m_objects.Find(Function(o) o.objectname = name)
+        End Function
+
         Public Sub SetEditVisibleStateToObject(ByVal name As String, ByVal state As Integer)
-            m_objects.Find(Function(o) o.objectname = name).IsEditVisible = state <> 0
+            Find(name).IsEditVisible = state <> 0
         End Sub
 
         Public Sub SelectObjectByName(ByVal name As String)
@@ -83,7 +88,7 @@ Namespace LMHypKernelWrp10
         End Sub
 
         Private Sub MoveAmongSiblings(ByVal name As String, ByVal offset As Integer)
-            Dim obj As CLMObject = m_objects.Find(Function(o) o.objectname = name)
+            Dim obj As CLMObject = Find(name)
             Dim siblings As List(Of CLMObject) = obj.m_parent.m_children
             Dim i As Integer = siblings.IndexOf(obj)
             If i + offset < 0 OrElse i + offset >= siblings.Count Then Exit Sub
@@ -169,8 +174,7 @@ Namespace LMHypKernelWrp10
 
         ''' <summary>Moves the named object under this one.</summary>
         Public Sub AddChild(ByVal name As String)
-            Dim obj As CLMObject = Nothing
-            m_kernel.GetObjectFromName(name, obj)
+            Dim obj As CLMObject = m_kernel.Find(name)
             obj.m_parent.m_children.Remove(obj)
             obj.m_parent = Me
             m_children.Add(obj)
@@ -207,6 +211,13 @@ Namespace KernFileIO
             text = Strings(m_next)
             m_next += 1
         End Sub
+
+        ''' <summary>Whether LoadStringW has read every string.</summary>
+        Public ReadOnly Property AtEnd As Boolean
+            Get
+                Return m_next >= Strings.Count
+            End Get
+        End Property
 
         ''' <summary>Everything written, as one text (an exported file).</summary>
         Public Overrides Function ToString() As String
