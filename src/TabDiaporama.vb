@@ -286,7 +286,8 @@ Public Class TabDiaporama
 
     Private Sub txtTitle_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.LostFocus
         If m_blnInitDone = False Then Exit Sub
-        ' The catch absorbs failures such as index -1 when no slide is selected.
+        ' With no slide selected there is no title to store.
+        If lbxSelectSlide.SelectedIndex = -1 Then Exit Sub
         Try
             m_kernel.undopropertyMarkBegin(False)
             m_kernel.PushUndoModifyObject(m_objwrp, False)
@@ -295,15 +296,16 @@ Public Class TabDiaporama
             Dim selectedIndex As Integer = lbxSelectSlide.SelectedIndex
             ' The title is kept in two places: the diaporama's titles map and the slide's m_Title.
             m_obj.m_content("titles")(objName) = value
-            lbxSelectSlide.Items(selectedIndex) = objName & " - " & value
+            lbxSelectSlide.Items(selectedIndex) = objName & "  -  " & value
             Dim objCanvas As OBJCanvas = Nothing
             objCanvas = m_kernelmanage.GetManageObjectFromName(m_kernel, objName)
             objCanvas.m_Title = value
 
             m_kernel.RaiseEventObjectMoved(-1)
-            m_kernel.undopropertyMarkEnd(False)
         Catch
-            'Do nothing in case of bad index
+            'Do nothing when the slide's canvas object is missing
+        Finally
+            m_kernel.undopropertyMarkEnd(False)
         End Try
 
     End Sub
@@ -438,11 +440,10 @@ Public Class TabDiaporama
 
     Private Sub btnMoveUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMoveUp.Click
         If m_blnInitDone = False Then Exit Sub
-        m_kernel.undopropertyMarkBegin(False)
-        m_kernel.PushUndoModifyObject(m_objwrp, False)
-
         ' The first slide cannot move up.
         If lbxSelectSlide.SelectedIndex = 0 Then Exit Sub
+        m_kernel.undopropertyMarkBegin(False)
+        m_kernel.PushUndoModifyObject(m_objwrp, False)
 
         Dim objName As String = getSelectedSlideName()
         m_kernel.ZorderUP(objName)
@@ -455,11 +456,10 @@ Public Class TabDiaporama
 
     Private Sub btnMoveDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMoveDown.Click
         If m_blnInitDone = False Then Exit Sub
-        m_kernel.undopropertyMarkBegin(False)
-        m_kernel.PushUndoModifyObject(m_objwrp, False)
-
         ' The last slide cannot move down.
         If lbxSelectSlide.SelectedIndex = lbxSelectSlide.Items.Count - 1 Then Exit Sub
+        m_kernel.undopropertyMarkBegin(False)
+        m_kernel.PushUndoModifyObject(m_objwrp, False)
 
         Dim objName As String = getSelectedSlideName()
         m_kernel.ZorderDOWN(objName)

@@ -96,11 +96,16 @@ Namespace LMHypKernelWrp10
             siblings(i + offset) = obj
         End Sub
 
-        ' The editor's undo work, not needed by the stand-in.
+        ' The editor groups the undo steps between a begin and an end mark; the stand-in keeps only
+        ' how many groups are open, and no undo steps.
+        Public m_undoMarks As Integer
+
         Public Sub undopropertyMarkBegin(ByVal b As Boolean)
+            m_undoMarks += 1
         End Sub
 
         Public Sub undopropertyMarkEnd(ByVal b As Boolean)
+            m_undoMarks -= 1
         End Sub
 
         Public Sub PushUndoModifyObject(ByVal obj As CLMObject, ByVal b As Boolean)
@@ -133,7 +138,7 @@ Namespace LMHypKernelWrp10
         Public dllname As String
         Public x, y, w, h As Integer
         Public floating As Integer
-        Public margin_top, margin_bottom, margin_left As Integer
+        Public margin_top, margin_bottom, margin_left, margin_right As Integer
         Public padding_top, padding_bottom, padding_left, padding_right As Integer
         Public IsFullWidth As Integer
         Public Lock As Boolean

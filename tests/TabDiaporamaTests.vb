@@ -181,11 +181,13 @@ Public Class TabDiaporamaTests
         Find(Of Button)("btnMoveDown").PerformClick()
         Find(Of Button)("btnMoveDown").PerformClick()
         Assert.Equal({names(1), names(2), names(0)}, Slides(d))
+        Assert.Equal(0, m_kernel.m_undoMarks)
         Find(Of Button)("btnMoveUp").PerformClick()
         Assert.Equal({names(1), names(0), names(2)}, Slides(d))
         list.SelectedIndex = 0
         Find(Of Button)("btnMoveUp").PerformClick()
         Assert.Equal({names(1), names(0), names(2)}, Slides(d))
+        Assert.Equal(0, m_kernel.m_undoMarks)
     End Sub
 
     <Fact>
