@@ -126,7 +126,7 @@ Public Class OBJDiaporama
             m_objectwrp.margin_top = 3
             m_objectwrp.margin_bottom = 3
             m_objectwrp.margin_left = 0
-            m_objectwrp.margin_left = 0
+            m_objectwrp.margin_right = 0
             m_objectwrp.IsFullWidth = -1
 
         End If
@@ -508,7 +508,8 @@ Public Class OBJDiaporama
                     titleStr = ""
                 End Try
 
-                titlesStr += "$(""#" & objname & """).append(""<div class='rsTmb'>" & titleStr & "</div>"");"
+                ' The title is text: HTML-encoded for the tab, then escaped for the script string.
+                titlesStr += "$(""#" & objname & """).append(""<div class='rsTmb'>" & System.Web.HttpUtility.JavaScriptStringEncode(System.Net.WebUtility.HtmlEncode(titleStr)) & "</div>"");"
 
 
             Next
@@ -749,19 +750,19 @@ Public Class OBJDiaporama
 
     Private Sub SetTitles()
         Dim strarrayobject() As String
-        Dim LMCanvasobj As LMCanvas.OBJCanvas = Nothing
         Dim canvasobject As LMHypKernelWrp10.CLMObject
         m_objectwrp.GetChildsName(strarrayobject)
         For iobj As Integer = 0 To strarrayobject.Length - 1
             Dim objname As String = strarrayobject(iobj)
+            Dim LMCanvasobj As LMCanvas.OBJCanvas = Nothing
             m_kernel.GetObjectFromName(objname, canvasobject)
 
             Try
                 LMCanvasobj = CType(m_kernelmanage.GetManageObjectFromName(m_kernel, strarrayobject(iobj)), LMCanvas.OBJCanvas)
-                ' A slide with no stored title has its title cleared.
+                ' A slide with no stored title has its title cleared; a child that is no canvas is skipped.
                 LMCanvasobj.m_Title = m_content("titles")(objname)
             Catch ex As Exception
-                LMCanvasobj.m_Title = ""
+                If LMCanvasobj IsNot Nothing Then LMCanvasobj.m_Title = ""
             End Try
 
         Next
@@ -881,10 +882,10 @@ Public Class OBJDiaporama
         MyBase.ApplyPropertyBagToObject(jsonDataContent)
 
         Try
-            ' Only navigationType is taken from the property bag. A "NULL" value is ignored, and a
-            ' value that cannot be converted is silently skipped.
+            ' Only navigationType is taken from the property bag, as a number or a string. A "NULL"
+            ' value is ignored, and a value that cannot be converted is silently skipped.
             If jsonDataContent.ContainsKey("navigationType") AndAlso jsonDataContent("navigationType").ToString() <> "NULL" Then
-                m_content("navigationType") = CType(jsonDataContent("navigationType"), Integer)
+                m_content("navigationType") = CInt(jsonDataContent("navigationType").ToString())
             End If
         Catch
         End Try

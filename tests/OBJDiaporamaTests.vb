@@ -128,6 +128,13 @@ Public Class OBJDiaporamaTests
             Assert.Contains("autoplay: {enabled: false", fio.ToString())
             Assert.EndsWith(").css(""opacity"",""1"");LMObjects[objindex++] = LMDiv(base);", fio.ToString())
         Next
+        ' A title is text: its quotes and markup neither end the script string nor become tags.
+        d.m_content("titles")(slide) = "Say ""hi"" <b>"
+        Dim quoted As New KernFileIO.KernFileIO
+        d.ExportToDHTML(quoted, d.ObjectName, "base")
+        Assert.DoesNotContain("""hi""", quoted.ToString())
+        Assert.DoesNotContain("<b>", quoted.ToString())
+        Assert.Contains("quot;hi", quoted.ToString())
 
         d.m_content("autoplay") = 3
         d.m_content("orientation") = 1
@@ -210,7 +217,9 @@ Public Class OBJDiaporamaTests
         Dim d = NewSlideshow()
         d.ApplyPropertyBag("{""navigationType"":2}")
         Assert.Equal(2, CInt(d.m_content("navigationType")))
+        d.ApplyPropertyBag("{""navigationType"":""3""}")
+        Assert.Equal(3, CInt(d.m_content("navigationType")))
         d.ApplyPropertyBag("{""navigationType"":""NULL""}")
-        Assert.Equal(2, CInt(d.m_content("navigationType")))
+        Assert.Equal(3, CInt(d.m_content("navigationType")))
     End Sub
 End Class
