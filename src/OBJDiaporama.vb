@@ -70,9 +70,9 @@ Public Class OBJDiaporama
     '''     Then, the IDE will display this image instead for user performance.
     '''     <see cref="KernelManageObject.CLMManageObject.ProvideSnapShot">See ProvideSnapShot</see>
     '''     </summary>
-    Public m_snappyShot As Image = Nothing
+    Public m_snapShot As Image = Nothing
 
-    Private m_snappyShotIsReady As Boolean = False
+    Private m_snapShotIsReady As Boolean = False
 
     Public m_content As LitJson.JsonData
 

@@ -403,7 +403,7 @@ Public Class TabDiaporama
         txtFilename.Text = selectedSlide.m_BodyBGFilename
     End Sub
 
-    Private Sub UcLibBodyGradientColor1_SettingChanged() Handles UcLibBackgroundColor1.SettingChanged
+    Private Sub UcLibBackgroundColor1_SettingChanged() Handles UcLibBackgroundColor1.SettingChanged
         If m_blnInitDone = False Then Exit Sub
         Dim currentSlide As OBJCanvas = GetCurrentSlide()
         If currentSlide Is Nothing Then Exit Sub
@@ -415,7 +415,7 @@ Public Class TabDiaporama
         m_kernel.RaiseEventObjectMoved(-1)
     End Sub
 
-    Private Sub UcLibBodyGradientColor2_SettingChanged() Handles UcLibBackgroundColor2.SettingChanged
+    Private Sub UcLibBackgroundColor2_SettingChanged() Handles UcLibBackgroundColor2.SettingChanged
         If m_blnInitDone = False Then Exit Sub
         Dim currentSlide As OBJCanvas = GetCurrentSlide()
         If currentSlide Is Nothing Then Exit Sub
@@ -493,7 +493,7 @@ Public Class TabDiaporama
     ''' This runs when m_obj raises OnParentChange, because moving the diaporama changes whether
     ''' full width is allowed.
     ''' </summary>
-    Private Sub cbxExtensible_EnabledChanged() Handles m_obj.OnParentChange
+    Private Sub m_obj_OnParentChange() Handles m_obj.OnParentChange
         If m_blnInitDone = False Then Exit Sub
         m_kernel.PushUndoModifyObject(m_objwrp, False)
         If m_kernel.isjQueryMobileVersion Then

@@ -40,7 +40,7 @@ Public Class PositionTab
             Dim row As Integer = 8 + 28 * m_boxes.Count
             Controls.Add(New Label With {.Text = field & ":", .Location = New Point(8, row + 3), .AutoSize = True})
             Dim box As New NumericUpDown With {.Location = New Point(70, row), .Maximum = 10000, .Minimum = -10000}
-            AddHandler box.ValueChanged, AddressOf Resize
+            AddHandler box.ValueChanged, AddressOf MoveAndResize
             m_boxes.Add(field, box)
             Controls.Add(box)
         Next
@@ -56,7 +56,7 @@ Public Class PositionTab
         m_obj = obj
     End Sub
 
-    Private Overloads Sub Resize()
+    Private Sub MoveAndResize()
         If m_obj Is Nothing Then Exit Sub
         m_obj.SetXYWH(m_boxes("X").Value, m_boxes("Y").Value, m_boxes("Width").Value, m_boxes("Height").Value, True)
         m_obj.m_manage.ReGenerate()
