@@ -517,7 +517,7 @@ Public Class OBJDiaporama
 
         End If
         ' This pairs with the opacity:0 rule written by BuildCSSString.
-        Dim showDiaporamaStr As String = "$(""#" & ObjectName & """).css(""opacity"",""" & 1 & """);"
+        Dim showDiaporamaStr As String = "$(""#" & ObjectName & """).css(""opacity"",""1"");"
 
         If m_kernel.isjQueryMobileVersion() = False Then
             ' move extensible object after the page content using append
@@ -733,7 +733,6 @@ Public Class OBJDiaporama
 
     Private Sub maximizeChildren()
         Dim strarrayobject() As String
-        Dim LMCanvasobj As LMCanvas.OBJCanvas = Nothing
         Dim canvasobject As LMHypKernelWrp10.CLMObject
         m_objectwrp.GetChildsName(strarrayobject)
         For iobj As Integer = 0 To strarrayobject.Length - 1

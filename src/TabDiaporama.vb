@@ -255,7 +255,6 @@ Public Class TabDiaporama
     ''' as choosen by listbox lbxSelectSlide
     ''' </summary>
     Private Function getSelectedSlideName() As String
-        Dim data As JsonData = New JsonData
         Dim objName As String = ""
         Dim selectedIndex As Integer = lbxSelectSlide.SelectedIndex
         Dim list() As String
@@ -297,8 +296,7 @@ Public Class TabDiaporama
             ' The title is kept in two places: the diaporama's titles map and the slide's m_Title.
             m_obj.m_content("titles")(objName) = value
             lbxSelectSlide.Items(selectedIndex) = objName & "  -  " & value
-            Dim objCanvas As OBJCanvas = Nothing
-            objCanvas = m_kernelmanage.GetManageObjectFromName(m_kernel, objName)
+            Dim objCanvas As OBJCanvas = m_kernelmanage.GetManageObjectFromName(m_kernel, objName)
             objCanvas.m_Title = value
 
             m_kernel.RaiseEventObjectMoved(-1)
@@ -345,11 +343,8 @@ Public Class TabDiaporama
         If currentSlideName = "" Then
             Return Nothing
         End If
-        Dim manage As KernelManageObject.CLMManageObject = Nothing
-        ' The managed object is returned as an OBJCanvas. The result is Nothing when no slide is
-        ' selected.
-        manage = m_kernelmanage.GetManageObjectFromName(m_kernel, currentSlideName)
-        Return manage
+        ' The managed object is returned as an OBJCanvas.
+        Return m_kernelmanage.GetManageObjectFromName(m_kernel, currentSlideName)
     End Function
 
     Private Sub setGradientVisibility()
@@ -514,10 +509,6 @@ Public Class TabDiaporama
         Dim resultat As String
         Dim obj As OBJCanvas = GetCurrentSlide()
         If obj Is Nothing Then Return
-        Dim areYouSure As Boolean
-        If obj.m_BodyBGFilename = "" Then
-            areYouSure = True
-        End If
         ' An empty result means the dialog was cancelled. The same path means nothing changed.
         resultat = OpenFile.GetImageFile(Me, txtFilename.Text, True)
         If resultat = "" Then Exit Sub
